@@ -30,7 +30,7 @@ Public Class NinsyouUtil
         If Not CheckDllVersion() Then Return False
 
         '設定ファイルが存在しない場合にはエラーとして終了
-        If Settings.a Is Nothing Then Return False
+        If Settings._settings Is Nothing Then Return False
 
         '認証キーがない場合（おかしい）
         If String.IsNullOrEmpty(KEY_VALUE) Then Return False
