@@ -56,16 +56,16 @@ Public Class WebFileUtil
                 System.Net.WebRequest.DefaultWebProxy = Nothing
                 Application.DoEvents()
 
-                Dim wc As New System.Net.WebClient
-                Application.DoEvents()
+                Using wc As New System.Net.WebClient
+                    Application.DoEvents()
 
-                wc.Proxy = Nothing
-                Application.DoEvents()
+                    wc.Proxy = Nothing
+                    Application.DoEvents()
 
-                wc.DownloadFile(strWebUrl, strLocalFilePath)
-                Application.DoEvents()
+                    wc.DownloadFile(strWebUrl, strLocalFilePath)
+                    Application.DoEvents()
 
-                wc.Dispose()
+                End Using
             Else
                 ' Ten-second timeout, no UI, overwrite allowed.
                 My.Computer.Network.DownloadFile(strWebUrl, strLocalFilePath, "", "", False, 10000, True)
@@ -73,6 +73,8 @@ Public Class WebFileUtil
 
             Application.DoEvents()
             Return True
+        Catch ex As WebException When isTimeout
+            Throw
         Catch ex As Exception
             Return False
         End Try

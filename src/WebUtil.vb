@@ -78,7 +78,7 @@ Public Class WebUtil
             Application.DoEvents()
             hismlIFrames = DirectCast(HtmlDoc.getElementsByTagName("iframe"), mshtml.IHTMLElementCollection)
 
-            Dim oFrame As mshtml.HTMLFrameElement
+            Dim oFrame As mshtml.IHTMLFrameBase
             For Each oFrame In hismlIFrames
                 ' Frames whose src is already empty are skipped, so they are not reassigned.
                 If oFrame.src <> "" Then

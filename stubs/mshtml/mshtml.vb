@@ -13,8 +13,8 @@ Public Class HTMLDocument
 
 End Class
 
-Public Class HTMLFrameElement
+Public Interface IHTMLFrameBase
 
-    Public Property src As String
+    Property src As String
 
-End Class
+End Interface

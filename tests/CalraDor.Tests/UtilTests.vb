@@ -70,6 +70,10 @@ Public Class UtilTests
                 Assert.Null(WebFileUtil.GetDownloadFileText("http://license-admin.example/manage/free.txt", isTimeout))
             Next
             Assert.False(IO.File.Exists(IO.Path.Combine(Application.StartupPath, "prirorel.txt")))
+
+            ' A proxy that does not answer fails the timed download; it is tried again directly.
+            Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:9")
+            Assert.Equal("2.3.4.5", WebFileUtil.GetDownloadFileText("http://license-admin.example/manage/version.txt", True))
         Finally
             StubServer.Server.Stop()
             StubServer.Server.Version = "1.0.0.0"
