@@ -5,7 +5,7 @@ Public Class ValidateUtil
     ''' fails. Default range is 1 to Integer.MaxValue, so "0" warns about the minimum.
     ''' </summary>
     Public Shared Function CheckInteger(ByVal strLabel As String, ByVal strValue As String, ByRef intValue As Integer, _
-                                        Optional ByVal maxValue As Integer = 2147483647, Optional ByVal minValue As Integer = 1) As Boolean
+                                        Optional ByVal maxValue As Integer = Integer.MaxValue, Optional ByVal minValue As Integer = 1) As Boolean
 
         Dim IsNumeric As Boolean = Integer.TryParse(strValue, intValue)
 
