@@ -59,8 +59,7 @@ Public Class SystemUtil
 
             ' Only the file name is used as the value name, for example "C:\Tools\App.exe" becomes
             ' "App.exe".
-            Dim temp As Integer = ApplicationName.LastIndexOf("\")
-            ApplicationName = ApplicationName.Substring(temp + 1)
+            ApplicationName = ApplicationName.Substring(ApplicationName.LastIndexOf("\") + 1)
 
             '値を設定する
             regkey.SetValue(ApplicationName, value)
