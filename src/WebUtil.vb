@@ -71,15 +71,15 @@ Public Class WebUtil
     Public Shared Sub SetWebBrowserIFrameNothing(ByVal WebBrowser1 As WebBrowser)
 
         Try
-            Dim hismlIFrames As mshtml.IHTMLElementCollection = Nothing
+            Dim htmlIFrames As mshtml.IHTMLElementCollection = Nothing
 
             Dim HtmlDoc As mshtml.HTMLDocument = DirectCast(WebBrowser1.Document.DomDocument, mshtml.HTMLDocument)
 
             Application.DoEvents()
-            hismlIFrames = DirectCast(HtmlDoc.getElementsByTagName("iframe"), mshtml.IHTMLElementCollection)
+            htmlIFrames = HtmlDoc.getElementsByTagName("iframe")
 
             Dim oFrame As mshtml.IHTMLFrameBase
-            For Each oFrame In hismlIFrames
+            For Each oFrame In htmlIFrames
                 ' Frames whose src is already empty are skipped, so they are not reassigned.
                 If oFrame.src <> "" Then
                     oFrame.src = ""

@@ -7,7 +7,7 @@ End Interface
 
 Public Class HTMLDocument
 
-    Public Function getElementsByTagName(ByVal v As String) As IHTMLElementCollection
+    Public Function getElementsByTagName(ByVal tagName As String) As IHTMLElementCollection
         Throw New NotSupportedException("mshtml stand-in: no browser engine")
     End Function
 
